@@ -136,6 +136,8 @@ Public Class LicenceTests
         fichier.Cles.Add(New AzCleProduit With {.NomProduit = Produit, .Activation = "activation-en-clair",
                                                 .CleProduit = "cle-en-clair", .CodeProduit = "code-en-clair",
                                                 .DateExpiration = created.AddYears(1)})
+        ' Save replaces a longer file that stands at the path.
+        File.WriteAllText(xmlPath, New String("x"c, 10000))
         fichier.Save(xmlPath)
         Dim text As String = File.ReadAllText(xmlPath)
         Dim lu As New SolmeVexFile(xmlPath)
