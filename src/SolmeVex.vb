@@ -29,6 +29,7 @@ Public Class SolmeVex
     Private _cleProduit As String = ""
     Private _codeProduit As String = ""
     Private _dateInstallation As Date
+    Private _version As String = ""
 
     Public Property NomProduit() As String
         Get
@@ -143,11 +144,18 @@ Public Class SolmeVex
     End Property
     Public Property Version() As String
         Get
-            Version = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\GOazimut\" & m_sNomProduit, "Version", Nothing))
-
+            If Me.InMemory Then
+                Version = _version
+            Else
+                Version = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\GOazimut\" & m_sNomProduit, "Version", Nothing))
+            End If
         End Get
         Set(ByVal Value As String)
-            My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\GOazimut\" & m_sNomProduit, "Version", Value)
+            If Me.InMemory Then
+                _version = Value
+            Else
+                My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\GOazimut\" & m_sNomProduit, "Version", Value)
+            End If
         End Set
     End Property
     Public ReadOnly Property LicenceLimitee() As Boolean

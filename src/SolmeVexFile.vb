@@ -45,7 +45,7 @@ Public Class SolmeVexFile
 
     Public Sub Load(ByVal xmlPath As String)
         Dim lic As SolmeVexFile
-        Using fs As New FileStream(xmlPath, FileMode.Open)
+        Using fs As New FileStream(xmlPath, FileMode.Open, FileAccess.Read)
             Dim serializer As New XmlSerializer(GetType(SolmeVexFile))
             lic = CType(serializer.Deserialize(fs), SolmeVexFile)
             With lic
@@ -99,5 +99,13 @@ Public Class SolmeVexFile
             fs.Flush()
             fs.Close()
         End Using
+        ' Only the file holds the encrypted keys: the object gets its plain values back.
+        For Each cle As AzCleProduit In Cles
+            With cle
+                .Activation = Decript(cle.Activation)
+                .CleProduit = Decript(cle.CleProduit)
+                .CodeProduit = Decript(cle.CodeProduit)
+            End With
+        Next
     End Sub
 End Class

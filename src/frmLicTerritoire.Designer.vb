@@ -112,7 +112,7 @@ Partial Class frmLicTerritoire
         Me.lblAucunTerr.Name = "lblAucunTerr"
         Me.lblAucunTerr.Size = New System.Drawing.Size(407, 14)
         Me.lblAucunTerr.TabIndex = 5
-        Me.lblAucunTerr.Text = "Aucun territoire n'est sous license."
+        Me.lblAucunTerr.Text = "Aucun territoire n'est sous licence."
         '
         'frmLicTerritoire
         '

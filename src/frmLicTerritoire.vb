@@ -45,6 +45,8 @@ Public Class frmLicTerritoire
                             MessageBoxIcon.Exclamation)
             Return
         End If
+        ' Read before the old file is deleted, which may be the picked file itself.
+        Dim contenu As Byte() = System.IO.File.ReadAllBytes(fichlic.FullName)
 
         'verifie si un fichier de territoire existe
         If System.IO.File.Exists(destinationfile) Then
@@ -54,15 +56,14 @@ Public Class frmLicTerritoire
                                    MessageBoxButtons.YesNo, _
                                    MessageBoxIcon.Question)
             If resp = Windows.Forms.DialogResult.Yes Then
-                ' File.Copy below does not overwrite, so the old file is deleted first; answering
-                ' No returns with it left in place.
+                ' The old file is deleted first; answering No returns with it left in place.
                 System.IO.File.Delete(destinationfile)
             Else
                 Return
             End If
         End If
 
-        System.IO.File.Copy(fichlic.FullName, destinationfile)
+        System.IO.File.WriteAllBytes(destinationfile, contenu)
 
         ' The candidate object is dropped here, and the licence's own territory object is reloaded
         ' so that it reads the newly copied file.
@@ -73,8 +74,8 @@ Public Class frmLicTerritoire
         ' 2, and 3 also give 2.
         Dim ntrr = CInt(lic.Territoires.Count / 2)
         Dim nbtrr As String
-        ' The singular message is used only when exactly one territory results, including when 2
-        ' or 3 entries round to 1.
+        ' The singular message is used only when exactly one territory results, which only 2
+        ' entries give.
         If ntrr = 1 Then
             nbtrr = String.Format(My.Resources.MsgTerritoireActive1, ntrr)
         Else

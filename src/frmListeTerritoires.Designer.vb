@@ -36,7 +36,7 @@ Partial Class frmListeTerritoires
         Me.TableLayoutPanel1.ColumnCount = 1
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 0, 0)
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(190, 272)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
         Me.TableLayoutPanel1.RowCount = 1
@@ -68,7 +68,7 @@ Partial Class frmListeTerritoires
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(153, 23)
         Me.Button1.TabIndex = 2
-        Me.Button1.Text = "Ajouter des terrtoires..."
+        Me.Button1.Text = "Ajouter des territoires..."
         Me.Button1.UseVisualStyleBackColor = True
         '
         'frmListeTerritoires

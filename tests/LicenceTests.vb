@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Drawing
 Imports Daltatia.Licence
 Imports Microsoft.Win32
 Imports Resources = Daltatia.Licence.My.Resources.Resources
@@ -97,9 +98,13 @@ Public Class LicenceTests
     Public Sub TerritoryListIsEmptyWithoutLicenceAndItsButtonOpensTheFileDialog()
         Dim title As String = "", fileTitle As String = ""
         Dim count As Integer = -1
+        Dim fermer As Rectangle, panel As Size, texte As Size
         Answer(Sub() DisplayFunction.AfficherListeTerritoires(_licence),
                OnForm(Of frmListeTerritoires)(Sub(f)
                                                   title = f.Text
+                                                  fermer = Find(f, "Cancel_Button").Bounds
+                                                  texte = TextRenderer.MeasureText(Find(f, "Cancel_Button").Text, f.Font)
+                                                  panel = Find(f, "TableLayoutPanel1").ClientSize
                                                   count = CType(Find(f, "lstTerritoires"), ListBox).Items.Count
                                                   Press(f, "Button1")
                                               End Sub),
@@ -111,6 +116,9 @@ Public Class LicenceTests
 
         Assert.Equal(String.Format(Resources.ListeTerritoire_FormTitle, Produit), title)
         Assert.Equal(0, count)
+        ' The Fermer button shows its whole text inside its panel.
+        Assert.True(fermer.Width > texte.Width AndAlso fermer.Left >= 0 AndAlso fermer.Right <= panel.Width,
+                    fermer.ToString() & " " & texte.ToString() & " " & panel.ToString())
         Assert.Equal(String.Format(Resources.LicenceTerritoire_FormTitle, Produit), fileTitle)
     End Sub
 
@@ -139,8 +147,14 @@ Public Class LicenceTests
         ' Save replaces a longer file that stands at the path.
         File.WriteAllText(xmlPath, New String("x"c, 10000))
         fichier.Save(xmlPath)
+        ' Saving the same object again writes the same plain values.
+        fichier.Save(xmlPath)
         Dim text As String = File.ReadAllText(xmlPath)
-        Dim lu As New SolmeVexFile(xmlPath)
+        Dim lu As SolmeVexFile
+        ' Another product may be reading the same file.
+        Using autreLecteur As New FileStream(xmlPath, FileMode.Open, FileAccess.Read, FileShare.Read)
+            lu = New SolmeVexFile(xmlPath)
+        End Using
         File.Delete(xmlPath)
 
         Assert.Contains("<CleProduit>", text)
@@ -153,6 +167,7 @@ Public Class LicenceTests
         Assert.Equal(Produit, cle.NomProduit)
         Assert.Equal("activation-en-clair", cle.Activation)
         Assert.Equal("cle-en-clair", cle.CleProduit)
+        Assert.Equal("cle-en-clair", fichier.Cles(0).CleProduit)
         Assert.Equal("code-en-clair", cle.CodeProduit)
         Assert.Equal(created.AddYears(1), cle.DateExpiration)
     End Sub
@@ -181,8 +196,11 @@ Public Class LicenceTests
         Assert.Equal("", memoire.CleProduit)
         memoire.CleProduit = "autre cle"
         memoire.DateInstallation = Today.AddDays(-1)
+        memoire.Version = "2.0"
         Assert.Equal("autre cle", memoire.CleProduit)
+        Assert.Equal("2.0", memoire.Version)
         Assert.Equal("cle", autre.CleProduit)
         Assert.Equal(Today, autre.DateInstallation)
+        Assert.Equal("1.2", autre.Version)
     End Sub
 End Class
