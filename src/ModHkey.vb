@@ -45,10 +45,10 @@ Friend Module ModHkey
         Dim lValue As Integer
         Dim sValue As String
         Select Case lType
-            Case 1  'REG_SZ
+            Case REG_SZ
                 sValue = vValue & Chr(0)
                 SetValueEx = RegSetValueExString(hKey, sValueName, 0, lType, sValue, Len(sValue))
-            Case 4
+            Case REG_DWORD
                 lValue = vValue
                 SetValueEx = RegSetValueExLong(hKey, sValueName, 0, lType, lValue, 4)
         End Select
@@ -67,16 +67,16 @@ Friend Module ModHkey
         lrc = RegQueryValueExNULL(lhKey, szValueName, 0, lType, 0, cch)
         If lrc <> ERROR_NONE Then Error 5
         Select Case lType
-            Case 1  'REG_SZ
+            Case REG_SZ
                 ' For strings 
-                sValue = New String(Chr(0), CType(cch, Integer))
+                sValue = New String(Chr(0), cch)
                 lrc = RegQueryValueExString(lhKey, szValueName, 0, lType, sValue, cch)
                 If lrc = ERROR_NONE Then
                     vValue = Left(sValue, cch - 1)
                 Else
                     vValue = Nothing
                 End If
-            Case 4
+            Case REG_DWORD
                 lrc = RegQueryValueExLong(lhKey, szValueName, 0, lType, lValue, cch)
                 If lrc = ERROR_NONE Then
                     vValue = lValue
