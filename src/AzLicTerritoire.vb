@@ -1,6 +1,5 @@
 Option Strict On
 
-Imports Daltatia.Resources
 Imports System.IO
 Imports System.Security.Cryptography
 
