@@ -147,14 +147,14 @@ Public Class SolmeVex
             If Me.InMemory Then
                 Version = _version
             Else
-                Version = Convert.ToString(My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\Software\GOazimut\" & m_sNomProduit, "Version", Nothing))
+                Version = Convert.ToString(My.Computer.Registry.GetValue(HKEY_LOCAL_GOAZIMUT & m_sNomProduit, "Version", Nothing))
             End If
         End Get
         Set(ByVal Value As String)
             If Me.InMemory Then
                 _version = Value
             Else
-                My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\Software\GOazimut\" & m_sNomProduit, "Version", Value)
+                My.Computer.Registry.SetValue(HKEY_LOCAL_GOAZIMUT & m_sNomProduit, "Version", Value)
             End If
         End Set
     End Property
