@@ -72,17 +72,17 @@ Public Class frmLicTerritoire
 
         ' The entry count is halved, and CInt rounds halves to even, so 6 entries give 3, 5 give
         ' 2, and 3 also give 2.
-        Dim ntrr = CInt(lic.Territoires.Count / 2)
-        Dim nbtrr As String
+        Dim nbTerritoires = CInt(lic.Territoires.Count / 2)
+        Dim msgTerritoires As String
         ' The singular message is used only when exactly one territory results, which only 2
         ' entries give.
-        If ntrr = 1 Then
-            nbtrr = String.Format(My.Resources.MsgTerritoireActive1, ntrr)
+        If nbTerritoires = 1 Then
+            msgTerritoires = String.Format(My.Resources.MsgTerritoireActive1, nbTerritoires)
         Else
-            nbtrr = String.Format(My.Resources.MsgTerritoireActiveN, ntrr)
+            msgTerritoires = String.Format(My.Resources.MsgTerritoireActiveN, nbTerritoires)
         End If
 
-        MessageBox.Show(nbtrr, _
+        MessageBox.Show(msgTerritoires, _
                         My.Resources.TitleFichierLic, _
                         MessageBoxButtons.OK, _
                         MessageBoxIcon.Information)
