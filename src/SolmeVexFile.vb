@@ -55,15 +55,19 @@ Public Class SolmeVexFile
                 Organisation = .Organisation
                 Poste = .Poste
             End With
-            For Each cle As AzCleProduit In Cles
-                With cle
-                    .Activation = Decript(cle.Activation)
-                    .CleProduit = Decript(cle.CleProduit)
-                    .CodeProduit = Decript(cle.CodeProduit)
-                End With
-            Next
+            DecriptCles()
             fs.Close()
         End Using
+    End Sub
+
+    Private Sub DecriptCles()
+        For Each cle As AzCleProduit In Cles
+            With cle
+                .Activation = Decript(cle.Activation)
+                .CleProduit = Decript(cle.CleProduit)
+                .CodeProduit = Decript(cle.CodeProduit)
+            End With
+        Next
     End Sub
 
     Friend Function Decript(ByVal value As String) As String
@@ -100,12 +104,6 @@ Public Class SolmeVexFile
             fs.Close()
         End Using
         ' Only the file holds the encrypted keys: the object gets its plain values back.
-        For Each cle As AzCleProduit In Cles
-            With cle
-                .Activation = Decript(cle.Activation)
-                .CleProduit = Decript(cle.CleProduit)
-                .CodeProduit = Decript(cle.CodeProduit)
-            End With
-        Next
+        DecriptCles()
     End Sub
 End Class
